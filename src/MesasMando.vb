@@ -151,7 +151,7 @@ Public Class MesasMando
 
     End Function
 
-    Public Function Traspasa_Mesa(ByVal DeNumMesa As String, ByVal ANumMesa As String) As Boolean
+    Public Function Traspasa_Mesa(ByVal DeNumMesa As String, ByVal ANumMesa As String) As String
 
         Actualiza_Estado_Mesa(DeNumMesa, 0, "")
 
@@ -841,7 +841,7 @@ L1:
         rs = Nothing
 
     End Sub
-    Public Function AccionesParaPosWin(ByVal NumMando As Integer, ByVal NumAccion As Integer, ByVal NumDocumento As String, Optional ByVal Observaciones As String = "") As Boolean
+    Public Function AccionesParaPosWin(ByVal NumMando As Integer, ByVal NumAccion As Integer, ByVal NumDocumento As String, Optional ByVal Observaciones As String = "") As String
         '-----------------------------------------------------------------------------------------------
         ' AÑADIMOS UNA LINEA AL ARCHIVO RALDAVO
         ' LO UTILIZAMOS PARA COMUNICAR EL TPV CON EL SERVIDOR
