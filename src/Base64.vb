@@ -20,7 +20,7 @@ Module Base64
         End If
 
         Try
-            Dim bmp As Bitmap = New Bitmap(rutaimg & extim)
+            Dim bmp As Bitmap = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(rutaimg & extim)))
             ' Always 145 by 145, so non-square pictures are stretched, then saved as JPEG.
             Dim ret As Bitmap = bmp.GetThumbnailImage(145, 145, Nothing, System.IntPtr.Zero)
             Dim ms = New IO.MemoryStream()

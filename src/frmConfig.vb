@@ -15,7 +15,7 @@ Public Class frmConfig
         nVariables.lkPoswinPort = txtPoswinPort.Text
         mINI.Raldavo_INI_Graba("Configuracion", "PoswinPort", txtPoswinPort.Text)
 
-        nVariables.lkSpeed = chkSpeed.Checked
+        nVariables.lkSpeed = mINI.Bool_01(chkSpeed.Checked)
         mINI.Raldavo_INI_Graba("Configuracion", "Speed", nVariables.lkSpeed)
 
         If chkArranqueDesdeTpv.Checked = True Then
@@ -38,7 +38,7 @@ Public Class frmConfig
             mINI.Raldavo_INI_Graba("Mesas", "Lista", "")
         Else
             nVariables.lkMesasLista = txtMesasTodas.Text
-            mINI.Raldavo_INI_Graba("Mesas", "Lista", "")
+            mINI.Raldavo_INI_Graba("Mesas", "Lista", nVariables.lkMesasLista)
         End If
 
         nVariables.lkMesasListaDiferentePorMando = rdoMesasDiferentesPorMando.Checked
