@@ -6,6 +6,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 bash stubs/db/start-db.sh
 for p in src/raldavocomandas.vbproj stubs/PosWinSocket stubs/notepad; do dotnet build -v q -nologo "$p" >/dev/null; done
+chmod +x stubs/notepad/bin/Debug/net48/notepad.exe    # Mono starts an executable assembly found on PATH
 mkdir -p run/poswin "run/C:/PosWin/raldavo/comandas"
 [ -f run/poswin/POSWIN.INI ] || cp stubs/poswin/POSWIN.INI run/poswin/
 ini="run/C:/PosWin/raldavo/comandas/ServerComandas.ini"
