@@ -11,7 +11,7 @@ mkdir -p run/poswin "run/C:/PosWin/raldavo/comandas"
 [ -f run/poswin/POSWIN.INI ] || cp stubs/poswin/POSWIN.INI run/poswin/
 ini="run/C:/PosWin/raldavo/comandas/ServerComandas.ini"
 [ -f "$ini" ] || printf '[Configuracion]\nPath=%s\nPoswinIP=127.0.0.1\nPoswinPort=3334\n' "$PWD/run/poswin" > "$ini"
-if ! (exec 3<>/dev/tcp/127.0.0.1/3334) 2>/dev/null; then
+if ! pgrep -f PosWinSocket.exe >/dev/null; then
   mono stubs/PosWinSocket/bin/Debug/net48/PosWinSocket.exe 3334 &
 fi
 cd run

@@ -3,11 +3,6 @@
 ''' </summary>
 <Collection("Programa")>
 Public Class DatosTests
-    Private ReadOnly p As Programa
-
-    Public Sub New(ByVal programa As Programa)
-        p = programa
-    End Sub
 
     <Fact>
     Public Sub ActualizaDatosFicherosBuildsTheScriptsAndTheTerminalsParameters()
