@@ -74,7 +74,7 @@ Namespace ADODB
 
         Public Sub Execute(ByVal CommandText As String)
             SyncLock Me
-                Using cmd As New MySqlCommand(Traduce(CommandText), cn)
+                Using cmd As MySqlCommand = Comando(Traduce(CommandText))
                     cmd.ExecuteNonQuery()
                 End Using
             End SyncLock
