@@ -7,6 +7,7 @@ Public Class frmConfig
     Private Sub butSalir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSalir.Click
 
         nVariables.lkPathImagenes = txtCarpetaImagenes.Text
+        If lkPathImagenes > "" And Strings.Right(lkPathImagenes, 1) <> "\" Then lkPathImagenes = lkPathImagenes & "\"
         mINI.Raldavo_INI_Graba("Configuracion", "PathImagenes", nVariables.lkPathImagenes)
 
         nVariables.lkPoswinIP = txtPoswinIP.Text

@@ -144,7 +144,11 @@ Public Class VentanaTests
         config.chkSpeed.Checked = True
         config.rdoListaMesasAutomatica.Checked = False
         config.rdoMesasDiferentesPorMando.Checked = False
+        ' The picture folder typed without its final separator serves at the next Refrescar Datos.
+        config.txtCarpetaImagenes.Text = Path.Combine(Programa.Carpeta, "imagenes")
         config.butSalir.PerformClick()
+        p.Ventana.butBD.PerformClick()
+        Assert.Contains("VALUES('001','Bebidas','0','False','001','BEBIDAS','data:Image/", Programa.Envia("TK|1|1|ALL_TABLES"))
         Assert.Equal("1", mINI.Raldavo_INI_Lee("Configuracion", "Speed"))
         ' The viewer skips its pause only when the setting reads "1".
         Assert.Equal("1", nVariables.lkSpeed)
