@@ -20,13 +20,14 @@ Module Base64
         End If
 
         Try
-            Dim bmp As Bitmap = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(rutaimg & extim)))
-            ' Always 145 by 145, so non-square pictures are stretched, then saved as JPEG.
-            Dim ret As Bitmap = bmp.GetThumbnailImage(145, 145, Nothing, System.IntPtr.Zero)
-            Dim ms = New IO.MemoryStream()
-            ret.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
-            Dim byteImage As String = Convert.ToBase64String(ms.ToArray())
-            Return "data:Image/jpg;base64," & byteImage
+            Using bmp As Bitmap = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(rutaimg & extim)))
+                ' Always 145 by 145, so non-square pictures are stretched, then saved as JPEG.
+                Using ret As Bitmap = bmp.GetThumbnailImage(145, 145, Nothing, System.IntPtr.Zero), ms = New IO.MemoryStream()
+                    ret.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
+                    Dim byteImage As String = Convert.ToBase64String(ms.ToArray())
+                    Return "data:Image/jpg;base64," & byteImage
+                End Using
+            End Using
         Catch ex As Exception
             Return ""
         End Try

@@ -653,7 +653,7 @@ Module LecturaTablas
             dVariables.MiConcepto.Insert = ""
 
             Do While Not rs.EOF
-                Cadena = "VALUES('" & rs("Código").Value.ToString & "','" & rs("Concepto").Value.ToString & "')"
+                Cadena = "VALUES('" & rs("Código").Value.ToString & "','" & rs("Concepto").Value.ToString.Replace("'", "''") & "')"
                 dVariables.MiConcepto.Insert = dVariables.MiConcepto.Insert & "INSERT INTO [CP Conceptos] " & Cadena & "|"
                 rs.MoveNext()
             Loop
@@ -719,7 +719,7 @@ Module LecturaTablas
             dVariables.MiImpuesto.Insert = ""
 
             Do While Not rs.EOF
-                Cadena = "VALUES('" & rs.Fields("Código Impuesto").Value.ToString & "','" & rs.Fields("Descripción").Value.ToString & "','" & rs.Fields("Porcentaje impuesto").Value.ToString & "','" & rs.Fields("Recargo Equivalencia").Value.ToString & "')"
+                Cadena = "VALUES('" & rs.Fields("Código Impuesto").Value.ToString & "','" & rs.Fields("Descripción").Value.ToString.Replace("'", "''") & "','" & rs.Fields("Porcentaje impuesto").Value.ToString & "','" & rs.Fields("Recargo Equivalencia").Value.ToString & "')"
                 dVariables.MiImpuesto.Insert = dVariables.MiImpuesto.Insert & "INSERT INTO [Impuestos] " & Cadena & "|"
                 rs.MoveNext()
             Loop
@@ -875,16 +875,19 @@ Module LecturaTablas
             dVariables.strSQL = "SELECT [Valor] From [Parametros Generales] WHERE [Parametros Generales].[ID]='" & Replace(IDparametro, "'", "''") & "' AND [Número Caja]='" & Replace(Mi_Caja, "'", "''") & "'"
             rs.Open(dVariables.strSQL, dVariables.cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
             If rs.EOF Then
+                rs.Close()
                 Dim mns As String
                 mns = "NO EXISTE PARÁMETRO: " & IDparametro & " de la Caja: " & Mi_Caja
                 MsgBox(mns, MsgBoxStyle.Information, "Atención")
                 Return ""
             End If
+            Dim Valor As Object = rs.Fields("Valor").Value
+            rs.Close()
 
-            If IsDBNull(rs.Fields("Valor").Value) = True Then
+            If IsDBNull(Valor) = True Then
                 Return ""
             Else
-                Return rs.Fields("Valor").Value
+                Return Valor
             End If
 
         Catch ex As Exception
@@ -937,11 +940,13 @@ Module LecturaTablas
                 ' Turno Actual is converted to Integer implicitly; a non-numeric value ends in the
                 ' catch.
                 Numero_Turno = rs1.Fields("Turno Actual").Value.ToString
+                rs1.Close()
                 Return True
             Else
                 ' 'NULO' is the sentinel Inializa_PARAMETROS tests for to mean "no open cash-up".
                 Numero_Arqueo = "NULO"
                 Numero_Turno = 0
+                rs1.Close()
                 Return 0
             End If
         Catch ex As Exception
@@ -970,8 +975,10 @@ Module LecturaTablas
                 dVariables.TarifaSalon(7) = "" & rs1.Fields("Tarifa Salon 7").Value
                 dVariables.TarifaSalon(8) = "" & rs1.Fields("Tarifa Salon 8").Value
                 dVariables.TarifaSalon(9) = "" & rs1.Fields("Tarifa Salon 9").Value
+                rs1.Close()
                 Return True
             Else
+                rs1.Close()
                 Return 0
             End If
         Catch ex As Exception
@@ -1015,6 +1022,7 @@ Module LecturaTablas
 
                 End If
             End With
+            rs2.Close()
 
             ' Neither table has a number for this till, so the counter is seeded at zero and the
             ' first receipt is numeroCaja & '000001'.

@@ -43,7 +43,7 @@ Public Class MesasMando
             sLinea = "VALUES('" &
             rs.Fields("Mesa").Value.ToString & "','" &
             rs.Fields("CodCamarero").Value.ToString & "','" &
-            rs.Fields("Camarero").Value.ToString & "','" &
+            SqlTexto(rs.Fields("Camarero").Value.ToString) & "','" &
             rs.Fields("Total").Value.ToString & "','" &
             rs.Fields("Comensales").Value.ToString & "','" &
             rs.Fields("Estado").Value.ToString & "')"
@@ -87,7 +87,7 @@ Public Class MesasMando
             sLinea = "VALUES('" &
             rs.Fields("Mesa").Value.ToString & "','" &
             rs.Fields("CodCamarero").Value.ToString & "','" &
-            rs.Fields("Camarero").Value.ToString & "','" &
+            SqlTexto(rs.Fields("Camarero").Value.ToString) & "','" &
             rs.Fields("Total").Value.ToString & "','" &
             rs.Fields("Comensales").Value.ToString & "','" &
             rs.Fields("Estado").Value.ToString & "')"
@@ -195,10 +195,8 @@ Public Class MesasMando
             sCrea = "VALUES("
             For a = 0 To rs.Fields.Count - 1
                 sValor = rs.Fields(a).Value.ToString
-                If rs.Fields(a).Name = "Descripción" Or rs.Fields(a).Name = "Descripción Breve" Then
-                    If rs.Fields(a).Value.ToString.Contains("'") Then
-                        sValor = rs.Fields(a).Value.ToString.Replace("'", "''")
-                    End If
+                If rs.Fields(a).Value.ToString.Contains("'") Then
+                    sValor = rs.Fields(a).Value.ToString.Replace("'", "''")
                 End If
                 sCrea = sCrea & "'" & sValor & "'"
                 If a < (rs.Fields.Count - 1) Then
@@ -210,6 +208,7 @@ Public Class MesasMando
             MiTicketLinea.Insert = MiTicketLinea.Insert & "INSERT INTO Tickets_Lineas " & sCrea & "|"
             rs.MoveNext()
         Loop
+        rs.Close()
 
         If MiTicketLinea.Insert.Length > 0 Then
 
@@ -236,6 +235,9 @@ Public Class MesasMando
         '---------------------------------------------------------
         Dim step1 As String = ""
 
+        ' The old lines are deleted and the new ones written in one transaction: on an error the
+        ' table keeps its lines.
+        cnn.BeginTrans()
         On Error GoTo L1
 
         step1 = "BORRADO MESA"
@@ -339,6 +341,7 @@ Public Class MesasMando
 
         rsLineas.Close()
         rsLineas = Nothing
+        cnn.CommitTrans()
 
         status = "OK"
 
@@ -351,6 +354,7 @@ L0:
         Exit Function
 L1:
         Console.Write(step1 & ": " & Err.Description)
+        cnn.RollbackTrans()
         Resume L0
         Exit Function
 
@@ -383,11 +387,13 @@ L1:
 
         Dim rs = New ADODB.Recordset
         rs.Open(strSQL, cnn)
+        Dim NumMax As Object = rs("NumMax").Value
+        rs.Close()
 
-        If IsDBNull(rs("NumMax").Value) Then
+        If IsDBNull(NumMax) Then
             Return cMiMando.ToString & "00000001"
         Else
-            Return Format(Val(rs("NumMax").Value) + 1, "000000000")
+            Return Format(Val(NumMax) + 1, "000000000")
         End If
 
     End Function
@@ -684,6 +690,8 @@ L1:
             rsCabeceraFacturas = Nothing
             rsPieFacturas = Nothing
 
+        Else
+            rsLineasFacturas.Close()
         End If
 
     End Sub

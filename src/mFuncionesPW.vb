@@ -32,11 +32,12 @@ Module mFuncionesPW
     Public Function mi_Bool(ByVal Dato As Object) As Boolean
         Try
 
-            Select Case Dato
-                Case 0, "0", "False", "Falso", ""
+            ' Compared as text: a number compared with "True" or "Falso" would throw.
+            Select Case CStr(Dato)
+                Case "0", "False", "Falso", ""
                     Return False
 
-                Case 1, -1, "1", "-1", "True", "Verdadero"
+                Case "1", "-1", "True", "Verdadero"
                     Return True
 
                 Case Else

@@ -45,6 +45,7 @@ Namespace ADODB
     ''' </summary>
     Public Class Connection
         Private cn As MySqlConnection
+        Private transaccion As MySqlTransaction
 
         Public Property ConnectionString As String = ""
 
@@ -80,8 +81,33 @@ Namespace ADODB
             End SyncLock
         End Sub
 
+        ''' <summary>
+        ''' From BeginTrans to CommitTrans or RollbackTrans, every command runs in one transaction.
+        ''' </summary>
+        Public Sub BeginTrans()
+            SyncLock Me
+                transaccion = cn.BeginTransaction()
+            End SyncLock
+        End Sub
+
+        Public Sub CommitTrans()
+            SyncLock Me
+                Dim t As MySqlTransaction = transaccion
+                transaccion = Nothing
+                t.Commit()
+            End SyncLock
+        End Sub
+
+        Public Sub RollbackTrans()
+            SyncLock Me
+                Dim t As MySqlTransaction = transaccion
+                transaccion = Nothing
+                t.Rollback()
+            End SyncLock
+        End Sub
+
         Friend Function Comando(ByVal sql As String) As MySqlCommand
-            Return New MySqlCommand(sql, cn)
+            Return New MySqlCommand(sql, cn, transaccion)
         End Function
 
         ''' <summary>

@@ -111,13 +111,17 @@ Public Class TerminalesTests
     End Sub
 
     <Fact>
-    Public Sub GrabaLineasWithAKeyThatIsNoColumnGivesTheError()
-        Dim r As String = Programa.Envia("TK|1|1|GRABA_LINEAS_MESA_ALL|6|" & Lineas("6", """Sabor"":""Fresa"""))
+    Public Sub GrabaLineasWithAKeyThatIsNoColumnGivesTheErrorAndKeepsTheLines()
+        Dim r As String = Programa.Envia("TK|1|1|GRABA_LINEAS_MESA_ALL|1|" & Lineas("1", """Sabor"":""Fresa"""))
         Assert.StartsWith("GRABA_LINEAS_MESA_ALL$ERROR AL GRABAR LINEAS. REVISE LA MESA EN EL TPV. Sabor: Fresa", r)
+        Assert.Equal(2L, Programa.Valor("SELECT COUNT(*) FROM [Tickets - Lineas] WHERE [Número Documento]='MESA__1'"))
     End Sub
 
     <Fact>
     Public Sub CobraMesaChargesTheTable()
+        ' The till's "print by default" parameter, written as text.
+        dVariables.cnn.Execute("UPDATE [Parametros Generales] SET Valor='True' WHERE ID='040045'")
+        LecturaTablas.ActualizaDatosFicheros()
         Dim r As String = Programa.Envia("TK|1|1|COBRA_MESA_ALL|3|" & Lineas("3",
             """Código Artículo"":""0001"",""Unidades Venta"":2,""Unidades Stock"":2,""Precio Venta Neto"":1.5,""Importe TOTAL"":3,""Comisión"":0,""IVA Venta"":2,""Porcentaje impuesto"":10",
             """Código Artículo"":""0006"",""Unidades Venta"":1,""Unidades Stock"":1,""Precio Venta Neto"":9.5,""Importe TOTAL"":9.5,""Comisión"":0,""IVA Venta"":3,""Porcentaje impuesto"":21,""Escandallos"":1") &
@@ -130,6 +134,7 @@ Public Class TerminalesTests
         Assert.Equal(0.27D, CDec(Programa.Valor("SELECT [Importe Impuesto 2] " & cabecera)))
         Assert.Equal(1.65D, CDec(Programa.Valor("SELECT [Importe Impuesto 3] " & cabecera)))
         Assert.Equal(DateTime.Today, Programa.Valor("SELECT Fecha " & cabecera))
+        Assert.Equal(True, Programa.Valor("SELECT [Documento Impreso] " & cabecera))
         Const pie As String = "FROM [Tickets - Pie] WHERE [Número Documento]='100000008'"
         Assert.Equal(7.5D, CDec(Programa.Valor("SELECT Cambio " & pie)))
         Assert.Equal("0001000042", Programa.Valor("SELECT [Número Justificante] " & pie))
