@@ -21,7 +21,7 @@ Public Class ControlVisorMando
 
     Private Sub LeeValoresMandoDelINI(ByVal nMando As Byte)
 
-        cDebug.NumeroDeMando = _NumeroDeMando
+        cDebug.NumeroDeMando = nMando
         cDebug.Capa = "Presentación"
         cDebug.ClaseForm = "ControlVisorMando"
 

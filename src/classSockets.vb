@@ -26,9 +26,12 @@ Public Class classSockets
                     End If
                     If clientSocket.Connected Then
                         EscribirSocket("LP", clientSocket) 'L=Aviso (Listo)
+                        ' The reply is also awaited three seconds at most.
+                        clientSocket.ReceiveTimeout = 3000
                         Estado = LeerSocket(clientSocket)
                         If Estado.Substring(0, 2).ToString <> "OK" Then
                             Estado = "Error de Conexión"
+                            Throw New Exception(Estado)
                         End If
                     End If
                     nVariables.lkSocketConectado = True

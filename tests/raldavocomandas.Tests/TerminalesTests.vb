@@ -159,7 +159,7 @@ Public Class TerminalesTests
     End Sub
 
     <Fact>
-    Public Sub NotificationThatFindsNobodyMarksThePosWinButtonRed()
+    Public Sub NotificationThatFindsNobodyOrNoAnswerMarksThePosWinButtonRed()
         Dim libre As New Sockets.TcpListener(IPAddress.Loopback, 0)
         libre.Start()
         nVariables.lkPoswinPort = CType(libre.LocalEndpoint, IPEndPoint).Port
@@ -168,7 +168,14 @@ Public Class TerminalesTests
             Programa.Envia("TK|1|1|COMPROBANTE|2")
             Assert.False(nVariables.lkSocketConectado)
             Assert.Equal(Color.Red, p.Ventana.butSocket.BackColor)
+            ' A peer that takes the connection and never answers.
+            nVariables.lkSocketConectado = True
+            libre.Start()
+            nVariables.lkPoswinPort = CType(libre.LocalEndpoint, IPEndPoint).Port
+            Programa.Envia("TK|1|1|COMPROBANTE|2")
+            Assert.False(nVariables.lkSocketConectado)
         Finally
+            libre.Stop()
             nVariables.lkPoswinPort = p.PuertoPosWin
         End Try
         Programa.Envia("TK|1|1|COMPROBANTE|2")
