@@ -31,6 +31,8 @@ Public Class classComunicaciones
     Dim miMando4 As New MesasMando
     Dim miMando5 As New MesasMando
     Dim miMando6 As New MesasMando
+    ' The fields above and the program's shared data serve one request at a time, from any listener.
+    Private Shared miPeticion As New Object
 
     Public Event MensajeTickets(ByVal sData As String)
     Public Event MensajeEnvios(ByVal sData As String)
@@ -83,10 +85,12 @@ Public Class classComunicaciones
 
             Catch he As HttpListenerException
                 cDebug.Graba_ControlDeErrores("2-StartRequests", he.Message)
+                Throw
             End Try
 
         Catch ex As Exception
             cDebug.Graba_ControlDeErrores("1-StartRequests", ex.Message)
+            Throw
         End Try
 
     End Sub
@@ -124,7 +128,7 @@ Public Class classComunicaciones
             ' do not write to the Output method here as its not on the correct thread
             Dim Request As HttpListenerRequest = context.Request
 
-            Dim Response As HttpListenerResponse = Nothing
+            Dim Response As HttpListenerResponse = context.Response
 
             Try
 
@@ -143,6 +147,8 @@ Public Class classComunicaciones
                     Exit Sub
                 End If
 
+                SyncLock miPeticion
+                miRESP = ""
                 miPET = sRequest.Split("|")
 
 
@@ -395,6 +401,8 @@ Public Class classComunicaciones
                                     miRESP = miPETCtrl + "$" + miMando5.Graba_Lineas_Mesa_All(miPETValue, miPETValue2)
                                 Case 6
                                     miRESP = miPETCtrl + "$" + miMando6.Graba_Lineas_Mesa_All(miPETValue, miPETValue2)
+                                Case Else
+                                    miRESP = miPETCtrl + "$"
                             End Select
 
                             Select Case miTKmando
@@ -415,6 +423,7 @@ Public Class classComunicaciones
                             RaiseEvent EstadoMandos(miTKmando, 5, False, "GRABA MESA: " + miPETValue, miTKnum)
                         Case "COBRA_MESA_ALL"
                             RaiseEvent EstadoMandos(miTKmando, 7, True, "COBRA MESA: " + miPETValue, miTKnum)
+                            miRESP = miPETCtrl + "$"
                             Select Case miTKmando
                                 Case 1
                                     If miMando1.Graba_Lineas_Mesa_All(miPETValue, miPETValue2) = "OK" Then
@@ -537,6 +546,7 @@ Public Class classComunicaciones
                 output.Write(buffer, 0, buffer.Length)
                 ' You must close the output streams.
                 output.Close()
+                End SyncLock
             Catch he As HttpListenerException
                 cDebug.Graba_ControlDeErrores("2-GetContextCallBack", he.Message)
             Finally

@@ -32,7 +32,7 @@ Public Class frmPrincipal
   Private Sub butConectar_Click(sender As Object, e As EventArgs) Handles butConectar.Click
 
     ' The Tag holds 0 while stopped and 1 while running. Code outside this handler sets the Tag
-    ' and then calls PerformClick to force a start or a stop.
+    ' and then calls PerformClick, or at load the handler itself, to force a start or a stop.
     If butConectar.Tag = 0 Then
       If nVariables.lkEsDemo Then
         ' Each start in demo mode builds a new classDemo and calls Conectar on it. Its PararEn and
@@ -41,8 +41,8 @@ Public Class frmPrincipal
         mDemo.Conectar()
         Me.Text = "Comandas 5.0 [Programa de demostración - Prohibida su venta]"
       End If
+      If Not MandosConectarTodos() Then Exit Sub
       butConectar.Tag = 1
-      MandosConectarTodos()
       butConectar.BackColor = Color.Green
       butConectar.ForeColor = Color.White
       butConectar.Text = "Conectado"
@@ -56,7 +56,7 @@ Public Class frmPrincipal
 
   End Sub
 
-  Private Sub MandosConectarTodos()
+  Private Function MandosConectarTodos() As Boolean
 
     Try
 
@@ -101,25 +101,31 @@ Public Class frmPrincipal
         ControlVisorMando5.Enabled = False
         ControlVisorMando6.Enabled = False
       End If
+      Return True
 
     Catch ex As Exception
+      ' A listener that can't start (its port in use): those started are stopped again.
       cDebug.Graba_ControlDeErrores("MandosConectarTodos", ex.Message)
+      MandosPararTodos()
+      MsgBox("Error al iniciar las comunicaciones: " & ex.Message)
+      Return False
     End Try
 
-  End Sub
+  End Function
 
   Private Sub MandosPararTodos()
 
     Try
-      mCom1.StopRequests()
-      mCom2.StopRequests()
-      mCom3.StopRequests()
+      ' A listener not made yet, as when an earlier one could not start, is Nothing.
+      mCom1?.StopRequests()
+      mCom2?.StopRequests()
+      mCom3?.StopRequests()
       ' This must use the same condition as MandosConectarTodos, because mCom4 to mCom6 exist only
       ' when NumMaxMandos is above 3.
       If NumMaxMandos > 3 Then
-        mCom4.StopRequests()
-        mCom5.StopRequests()
-        mCom6.StopRequests()
+        mCom4?.StopRequests()
+        mCom5?.StopRequests()
+        mCom6?.StopRequests()
       End If
     Catch ex As Exception
       MsgBox("Error al parar las comunicaciones: " & ex.Message)
@@ -163,8 +169,8 @@ Public Class frmPrincipal
 
     Try
 
-      ' The EstadoMandos handler writes to labels directly, without Invoke. This switch keeps
-      ' Windows Forms from throwing when those events are raised off the UI thread.
+      ' The handlers of the listeners' and the demo's events hand them to the window's thread
+      ' themselves; this switch only keeps Windows Forms from checking calls made off it.
       Control.CheckForIllegalCrossThreadCalls = False
 
       ' Pinto los datos de cabecera
@@ -233,9 +239,10 @@ Public Class frmPrincipal
         butSocket.BackColor = Color.Green
         butSocket.ForeColor = Color.White
 
-        ' Conecto los datos y ARRANCA TODOS LOS MANDOS
+        ' Conecto los datos y ARRANCA TODOS LOS MANDOS. Called, not clicked: during Load the
+        ' button can't be selected yet, and PerformClick would do nothing.
         butConectar.Tag = 0
-        butConectar.PerformClick()
+        butConectar_Click(butConectar, EventArgs.Empty)
 
 
       End If
@@ -389,6 +396,17 @@ Public Class frmPrincipal
 
     Try
 
+      ' The listeners raise this on their own threads: the panel is changed on the window's thread.
+      If Me.InvokeRequired Then
+        Me.Invoke(New Action(Of Byte, Byte, Boolean, String, String)(AddressOf mCom1_EstadoMandos), bNumMando, bNumPeticion, bEstado, sText, sNumTicket)
+        ' After a successful step this pauses for 50 ms on the thread that raised the event, unless
+        ' lkSpeed is "1".
+        If bEstado And nVariables.lkSpeed <> "1" Then
+          Threading.Thread.Sleep(50)
+        End If
+        Exit Sub
+      End If
+
       ' Color según el estado
       If Not bEstado Then
         ' Grey is used when bEstado is False, and near-black when it is True.
@@ -474,12 +492,6 @@ Public Class frmPrincipal
       End Select
 
       miControlVisor.lbl9.Text = sNumTicket
-
-      ' After a successful step this pauses for 50 ms on the thread that raised the event, unless
-      ' lkSpeed is "1".
-      If bEstado And nVariables.lkSpeed <> "1" Then
-        Threading.Thread.Sleep(50)
-      End If
 
     Catch ex As Exception
       cDebug.Graba_ControlDeErrores("mCom1_EstadoMandos", ex.Message)
@@ -567,6 +579,12 @@ Public Class frmPrincipal
   Private Sub mDemo_PararEn(Minutos As Integer) Handles mDemo.PararEn
     Try
 
+      ' The demo's timer raises this on its own thread: the button is changed on the window's thread.
+      If Me.InvokeRequired Then
+        Me.Invoke(New Action(Of Integer)(AddressOf mDemo_PararEn), Minutos)
+        Exit Sub
+      End If
+
       ' At zero minutes, setting the Tag to 1 sends the click down the stop branch.
       If Minutos = 0 Then
         butConectar.Tag = 1
@@ -589,6 +607,12 @@ Public Class frmPrincipal
 
   Private Sub mDemo_ReconectarEn(Segundos As Integer) Handles mDemo.ReconectarEn
     Try
+
+      ' The demo's timer raises this on its own thread: the button is changed on the window's thread.
+      If Me.InvokeRequired Then
+        Me.Invoke(New Action(Of Integer)(AddressOf mDemo_ReconectarEn), Segundos)
+        Exit Sub
+      End If
 
       ' At zero seconds, the wait ends and closing is allowed again. Setting the Tag to 0 sends
       ' the click down the start branch. For example, 125 seconds shows as "00:02:05".

@@ -56,8 +56,19 @@ Public Class Programa
         pwBD_MAESTRO = "PW8_EMP000_HOS" & pwEjercicioDefecto
         pwNUMERO_CAJA = mINI.PosWin_INI_Lee("ACCESO", "Caja")
 
-        Ventana = New frmPrincipal()
-        Ventana.Show()
+        ' The window runs its message loop on a thread of its own, as mMain.Main shows it, and the
+        ' listeners hand their events to it.
+        Dim creada As frmPrincipal = Nothing
+        Dim cargada As New ManualResetEvent(False)
+        Dim hiloVentana As New Thread(Sub()
+                                          creada = New frmPrincipal()
+                                          AddHandler creada.Load, Sub() cargada.Set()
+                                          creada.ShowDialog()
+                                      End Sub) With {.IsBackground = True}
+        hiloVentana.SetApartmentState(ApartmentState.STA)
+        hiloVentana.Start()
+        cargada.WaitOne()
+        Ventana = creada
     End Sub
 
     Private Sub AtiendePosWin()
@@ -128,7 +139,7 @@ Public Class Programa
 
     Public Sub Dispose() Implements IDisposable.Dispose
         nVariables.lkEsperaDemo = False
-        Ventana.Dispose()
+        Ventana.Invoke(New Action(AddressOf Ventana.Close))
         escucha.Stop()
     End Sub
 End Class

@@ -30,10 +30,30 @@ Public Class TerminalesTests
 
     <Fact>
     Public Sub StatusAnswersTerminalsOneToSixAndLightsTheirPanel()
+        ' The panel is changed on the window's thread, not on the listener's.
+        Dim hiloVentana As Integer = p.Ventana.Invoke(New Func(Of Integer)(Function() Threading.Thread.CurrentThread.ManagedThreadId))
+        Dim hilos As New List(Of Integer)
+        Dim anota As EventHandler = Sub() hilos.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        AddHandler p.Ventana.ControlVisorMando2.lblStatus.ForeColorChanged, anota
         Assert.Equal("STATUS$OK$5.0.0", Programa.Envia("TK|2|42|STATUS", "8502"))
+        RemoveHandler p.Ventana.ControlVisorMando2.lblStatus.ForeColorChanged, anota
+        Assert.Equal({hiloVentana, hiloVentana}, hilos)
         Assert.Equal("COMPROBAR CONEXIÓN", p.Ventana.ControlVisorMando2.lblStatus.Text)
         Assert.Equal("42", p.Ventana.ControlVisorMando2.lbl9.Text)
         Assert.Equal("STATUS$Mando NO Autorizado!", Programa.Envia("TK|7|1|STATUS"))
+    End Sub
+
+    <Fact>
+    Public Sub RequestsAtTheSameTimeGetEachTheirOwnAnswer()
+        Dim mesas() As String = Enumerable.Range(0, 20).Select(Function(i) If(i Mod 2 = 0, "1", "99")).ToArray()
+        Dim esperadas As New Dictionary(Of String, String) From {
+            {"1", Programa.Envia("TK|1|1|LEE_ESTADO_MESA|1")}, {"99", Programa.Envia("TK|1|1|LEE_ESTADO_MESA|99")}}
+        Dim respuestas(mesas.Length - 1) As String
+        Dim hilos As List(Of Threading.Thread) = Enumerable.Range(0, mesas.Length).Select(
+            Function(i) New Threading.Thread(Sub() respuestas(i) = Programa.Envia("TK|1|1|LEE_ESTADO_MESA|" & mesas(i)))).ToList()
+        hilos.ForEach(Sub(h) h.Start())
+        hilos.ForEach(Sub(h) h.Join())
+        Assert.Equal(mesas.Select(Function(m) esperadas(m)), respuestas)
     End Sub
 
     <Fact>
@@ -114,6 +134,11 @@ Public Class TerminalesTests
     Public Sub GrabaLineasWithAKeyThatIsNoColumnGivesTheErrorAndKeepsTheLines()
         Dim r As String = Programa.Envia("TK|1|1|GRABA_LINEAS_MESA_ALL|1|" & Lineas("1", """Sabor"":""Fresa"""))
         Assert.StartsWith("GRABA_LINEAS_MESA_ALL$ERROR AL GRABAR LINEAS. REVISE LA MESA EN EL TPV. Sabor: Fresa", r)
+        Assert.Equal(2L, Programa.Valor("SELECT COUNT(*) FROM [Tickets - Lineas] WHERE [Número Documento]='MESA__1'"))
+        ' A charge whose lines can't be saved answers no OK and charges nothing.
+        Programa.Envia("TK|1|1|IPSTAT")
+        r = Programa.Envia("TK|1|1|COBRA_MESA_ALL|1|" & Lineas("1", """Sabor"":""Fresa""") & "|12.5|20|1|0|01|1|Efectivo")
+        Assert.Equal("COBRA_MESA_ALL$", r)
         Assert.Equal(2L, Programa.Valor("SELECT COUNT(*) FROM [Tickets - Lineas] WHERE [Número Documento]='MESA__1'"))
     End Sub
 

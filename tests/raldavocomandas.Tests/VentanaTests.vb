@@ -17,6 +17,13 @@ Public Class VentanaTests
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Runs an action on the window's thread, as the user's clicks run.
+    ''' </summary>
+    Private Sub EnVentana(ByVal accion As Action)
+        p.Ventana.Invoke(accion)
+    End Sub
+
     Private Shared Function Espera(ByVal condicion As Func(Of Boolean)) As Boolean
         For intento As Integer = 1 To 200
             If condicion() Then Return True
@@ -39,10 +46,20 @@ Public Class VentanaTests
 
     <Fact>
     Public Sub ConectarStopsAndStartsTheListeners()
-        p.Ventana.butConectar.PerformClick()
+        EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
         Assert.Equal("Parado", p.Ventana.butConectar.Text)
         Assert.Throws(Of WebException)(Function() Programa.Envia("TK|1|1|IPSTAT"))
-        p.Ventana.butConectar.PerformClick()
+        ' A port in use: the message tells it, and the listeners started are stopped again.
+        Dim ocupado As New Sockets.TcpListener(IPAddress.Any, 8503)
+        ocupado.Start()
+        Try
+            Assert.StartsWith("Error al iniciar las comunicaciones", Programa.CierraMensaje(Sub() EnVentana(AddressOf p.Ventana.butConectar.PerformClick)))
+            Assert.Equal("Parado", p.Ventana.butConectar.Text)
+            Assert.Throws(Of WebException)(Function() Programa.Envia("TK|1|1|IPSTAT"))
+        Finally
+            ocupado.Stop()
+        End Try
+        EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
         Assert.Equal("Conectado", p.Ventana.butConectar.Text)
         Assert.Equal("IPSTAT$OK$5.0.0", Programa.Envia("TK|4|1|IPSTAT", "8504"))
     End Sub
@@ -50,21 +67,21 @@ Public Class VentanaTests
     <Fact>
     Public Sub ChannelPicksThePortBaseOfTheNextConnection()
         Dim bases As New List(Of String)
-        For canal As Integer = 0 To 5
-            p.Ventana.cboChannelPort.SelectedIndex = canal
+        For Each canal As Integer In Enumerable.Range(0, 6)
+            EnVentana(Sub() p.Ventana.cboChannelPort.SelectedIndex = canal)
             bases.Add(p.Ventana.txtPort.Text)
         Next
         Assert.Equal({"85", "83", "60", "61", "62", "63"}, bases)
-        p.Ventana.cboChannelPort.SelectedIndex = 2
+        EnVentana(Sub() p.Ventana.cboChannelPort.SelectedIndex = 2)
         Assert.Equal("2", mINI.Raldavo_INI_Lee("Configuracion", "Channel"))
         Try
-            p.Ventana.butConectar.PerformClick()
-            p.Ventana.butConectar.PerformClick()
+            EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
+            EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
             Assert.Equal("IPSTAT$OK$5.0.0", Programa.Envia("TK|1|1|IPSTAT", "6001"))
         Finally
-            p.Ventana.cboChannelPort.SelectedIndex = 0
-            p.Ventana.butConectar.PerformClick()
-            p.Ventana.butConectar.PerformClick()
+            EnVentana(Sub() p.Ventana.cboChannelPort.SelectedIndex = 0)
+            EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
+            EnVentana(AddressOf p.Ventana.butConectar.PerformClick)
         End Try
         Assert.Equal("IPSTAT$OK$5.0.0", Programa.Envia("TK|1|1|IPSTAT"))
     End Sub
@@ -72,10 +89,10 @@ Public Class VentanaTests
     <Fact>
     Public Sub RefrescarDatosReadsTheDatabaseAndThePanelsAgain()
         dVariables.cnn.Execute("UPDATE Familias SET Nombre='Entrantes fríos' WHERE [Código Familia]='002'")
-        Pulsa(p.Ventana.ControlVisorMando4.chkFAMLista)
+        EnVentana(Sub() Pulsa(p.Ventana.ControlVisorMando4.chkFAMLista))
         Assert.Equal("1", mINI.Raldavo_INI_Lee("Mando4", "FamiliaVerPorLista"))
         Assert.DoesNotContain("Entrantes fríos", Programa.Envia("TK|4|1|ALL_TABLES", "8504"))
-        p.Ventana.butBD.PerformClick()
+        EnVentana(AddressOf p.Ventana.butBD.PerformClick)
         Assert.Contains("INSERT INTO Familias VALUES('002','Entrantes fríos'", Programa.Envia("TK|4|1|ALL_TABLES", "8504"))
         Assert.Equal("True", Programa.Envia("TK|4|1|PARAM_SEG", "8504").Split("|"c)(4))
     End Sub
@@ -108,7 +125,7 @@ Public Class VentanaTests
         Assert.True(Espera(Function() p.Ventana.butConectar.Text.StartsWith("Demo en 00:04:5")))
         Assert.False(p.Ventana.butConectar.Enabled)
         Assert.Throws(Of WebException)(Function() Programa.Envia("TK|1|1|IPSTAT"))
-        Assert.Equal("Espere que termine el contador de Demo.", Programa.CierraMensaje(AddressOf p.Ventana.Close).Split(ControlChars.Cr)(0))
+        Assert.Equal("Espere que termine el contador de Demo.", Programa.CierraMensaje(Sub() EnVentana(AddressOf p.Ventana.Close)).Split(ControlChars.Cr)(0))
         Assert.True(p.Ventana.Visible)
         acelera("bTimer", 5)
         Assert.True(Espera(Function() p.Ventana.butConectar.Text = "Conectado"))
@@ -147,7 +164,7 @@ Public Class VentanaTests
         ' The picture folder typed without its final separator serves at the next Refrescar Datos.
         config.txtCarpetaImagenes.Text = Path.Combine(Programa.Carpeta, "imagenes")
         config.butSalir.PerformClick()
-        p.Ventana.butBD.PerformClick()
+        EnVentana(AddressOf p.Ventana.butBD.PerformClick)
         Assert.Contains("VALUES('001','Bebidas','0','False','001','BEBIDAS','data:Image/", Programa.Envia("TK|1|1|ALL_TABLES"))
         Assert.Equal("1", mINI.Raldavo_INI_Lee("Configuracion", "Speed"))
         ' The viewer skips its pause only when the setting reads "1".
