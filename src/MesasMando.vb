@@ -194,10 +194,7 @@ Public Class MesasMando
                 rs.Fields("Código Familia").Value.ToString & "')"
             sCrea = "VALUES("
             For a = 0 To rs.Fields.Count - 1
-                sValor = rs.Fields(a).Value.ToString
-                If rs.Fields(a).Value.ToString.Contains("'") Then
-                    sValor = rs.Fields(a).Value.ToString.Replace("'", "''")
-                End If
+                sValor = SqlTexto(rs.Fields(a).Value.ToString)
                 sCrea = sCrea & "'" & sValor & "'"
                 If a < (rs.Fields.Count - 1) Then
                     sCrea = sCrea & ","
