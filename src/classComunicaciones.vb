@@ -232,15 +232,15 @@ Public Class classComunicaciones
                             miRESP = miPETCtrl + "$" + "OK" + "$" + lkVersion
                         Case "STATUS"
                             If mandoOK Then
-                                RaiseEvent EstadoMandos(miTKmando, 1, True, "COMPROBAR CONEXIÓN", miTKnum)
+                                RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Status, True, "COMPROBAR CONEXIÓN", miTKnum)
                                 miRESP = miPETCtrl + "$" + "OK" + "$" + lkVersion
-                                RaiseEvent EstadoMandos(miTKmando, 1, False, "COMPROBAR CONEXIÓN", miTKnum)
+                                RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Status, False, "COMPROBAR CONEXIÓN", miTKnum)
                             Else
                                 miRESP = miPETCtrl + "$Mando NO Autorizado!"
                             End If
 
                         Case "ALL_TABLES"
-                            RaiseEvent EstadoMandos(miTKmando, 2, True, "ACTUALIZANDO FICHEROS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.ActualizacionFicheros, True, "ACTUALIZANDO FICHEROS", miTKnum)
                             miRESP = miPETCtrl + "$" + MiFamilia.Drop + "|" + MiArticulo.Drop + "|" + MiArticuloProp.Drop + _
                             "|" + MiArticuloPVP.Drop + "|" + MiArticuloMDconcep.Drop + "|" + MiArticuloMD.Drop + "|" + MiArticuloFF.Drop + "|" + MiEmpleado.Drop + _
                             "|" + MiCombinable.Drop + "|" + MiOrdenPlato.Drop + "|" + MiConcepto.Drop + "|" + MiTarifa.Drop + "|" + MiImpuesto.Drop + "|" + MiFormaPago.Drop + _
@@ -251,10 +251,10 @@ Public Class classComunicaciones
                             "|" + MiArticuloPVP.Insert + "|" + MiArticuloMDconcep.Insert + "|" + MiArticuloMD.Insert + "|" + MiArticuloFF.Insert + "|" + MiEmpleado.Insert + _
                             "|" + MiCombinable.Insert + "|" + MiOrdenPlato.Insert + "|" + MiConcepto.Insert + "|" + MiTarifa.Insert + "|" + MiImpuesto.Insert + "|" + MiFormaPago.Insert + _
                             "|" + MiplatoAutomatico.Insert
-                            RaiseEvent EstadoMandos(miTKmando, 2, False, "ACTUALIZANDO FICHEROS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.ActualizacionFicheros, False, "ACTUALIZANDO FICHEROS", miTKnum)
 
                         Case "PARAM_SEG"
-                            RaiseEvent EstadoMandos(miTKmando, 10, True, "LECTURA PARÁMETROS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.LecturaParametros, True, "LECTURA PARÁMETROS", miTKnum)
 
                             miRESP = miPETCtrl + "$" + parMando(miTKmando).Anulacion_Lineas.ToString + "|" + parMando(miTKmando).Invitacion_Total.ToString + "|" + _
                             parMando(miTKmando).Cambio_Importes.ToString + "|" + parMando(miTKmando).ComensalesObligatorios.ToString + "|" + parMando(miTKmando).FamiliaVerPorLista.ToString + "|" + _
@@ -264,9 +264,9 @@ Public Class classComunicaciones
                             TarifaSalon(0) + "|" + TarifaSalon(1) + "|" + TarifaSalon(2) + "|" + TarifaSalon(3) + "|" + TarifaSalon(4) + "|" + TarifaSalon(5) + "|" + _
                             TarifaSalon(6) + "|" + TarifaSalon(7) + "|" + TarifaSalon(8) + "|" + TarifaSalon(9) + "|" + parMando(miTKmando).MesasLista
 
-                            RaiseEvent EstadoMandos(miTKmando, 10, False, "LECTURA PARÁMETROS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.LecturaParametros, False, "LECTURA PARÁMETROS", miTKnum)
                         Case "MESAS_ABIERTAS"
-                            RaiseEvent EstadoMandos(miTKmando, 3, True, "VER MESAS ABIERTAS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.MesasAbiertas, True, "VER MESAS ABIERTAS", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.Leer_Mesas_Abiertas()
@@ -284,9 +284,9 @@ Public Class classComunicaciones
                                     miRESP = miPETCtrl + "$"
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 3, False, "VER MESAS ABIERTAS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.MesasAbiertas, False, "VER MESAS ABIERTAS", miTKnum)
                         Case "MESAS_ABIERTAS_TOTALES"
-                            RaiseEvent EstadoMandos(miTKmando, 3, True, "VER MESAS ABIERTAS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.MesasAbiertas, True, "VER MESAS ABIERTAS", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.Leer_Mesas_Abiertas_Totales()
@@ -304,9 +304,9 @@ Public Class classComunicaciones
                                     miRESP = miPETCtrl + "$"
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 3, False, "VER MESAS ABIERTAS", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.MesasAbiertas, False, "VER MESAS ABIERTAS", miTKnum)
                         Case "TRASPASO_MESA"
-                            RaiseEvent EstadoMandos(miTKmando, 5, True, "TRASPASO_MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.GrabaMesa, True, "TRASPASO_MESA", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.Traspasa_Mesa(miPETValue, miPETValue2)
@@ -325,9 +325,9 @@ Public Class classComunicaciones
 
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 5, False, "TRASPASO_MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.GrabaMesa, False, "TRASPASO_MESA", miTKnum)
                         Case "LEE_ESTADO_MESA"
-                            RaiseEvent EstadoMandos(miTKmando, 6, True, "LEE ESTADO MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.EstadoMesa, True, "LEE ESTADO MESA", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.Lee_Estado_Mesa(miPETValue)
@@ -345,9 +345,9 @@ Public Class classComunicaciones
                                     miRESP = miPETCtrl + "$"
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 6, False, "LEE ESTADO MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.EstadoMesa, False, "LEE ESTADO MESA", miTKnum)
                         Case "GRABA_ESTADO_MESA"
-                            RaiseEvent EstadoMandos(miTKmando, 6, True, "GRABA ESTADO MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.EstadoMesa, True, "GRABA ESTADO MESA", miTKnum)
                             miRESP = miPETCtrl + "$" + "OK"
                             Select Case miTKmando
                                 Case 1
@@ -364,9 +364,9 @@ Public Class classComunicaciones
                                     miMando6.Actualiza_Estado_Mesa(miPETValue, miPETValue2, miPETValue3)
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 6, False, "GRABA ESTADO MESA", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.EstadoMesa, False, "GRABA ESTADO MESA", miTKnum)
                         Case "LEE_LINEAS_MESA"
-                            RaiseEvent EstadoMandos(miTKmando, 4, True, "LEE MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.LeeMesa, True, "LEE MESA: " + miPETValue, miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.Lee_Lineas_Mesa(miPETValue)
@@ -384,9 +384,9 @@ Public Class classComunicaciones
                                     miRESP = miPETCtrl + "$"
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 4, False, "LEE MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.LeeMesa, False, "LEE MESA: " + miPETValue, miTKnum)
                         Case "GRABA_LINEAS_MESA_ALL"
-                            RaiseEvent EstadoMandos(miTKmando, 5, True, "GRABA MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.GrabaMesa, True, "GRABA MESA: " + miPETValue, miTKnum)
 
                             Select Case miTKmando
                                 Case 1
@@ -420,9 +420,9 @@ Public Class classComunicaciones
                                     miMando6.AccionesParaPosWin(miTKmando, 3, miPETValue, "")
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 5, False, "GRABA MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.GrabaMesa, False, "GRABA MESA: " + miPETValue, miTKnum)
                         Case "COBRA_MESA_ALL"
-                            RaiseEvent EstadoMandos(miTKmando, 7, True, "COBRA MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.CobraMesa, True, "COBRA MESA: " + miPETValue, miTKnum)
                             miRESP = miPETCtrl + "$"
                             Select Case miTKmando
                                 Case 1
@@ -455,9 +455,9 @@ Public Class classComunicaciones
 
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 7, False, "COBRA MESA: " + miPETValue, miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.CobraMesa, False, "COBRA MESA: " + miPETValue, miTKnum)
                         Case "COMPROBANTE"
-                            RaiseEvent EstadoMandos(miTKmando, 8, True, "IMPRIME COMPROBANTE", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, True, "IMPRIME COMPROBANTE", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.AccionesParaPosWin(miTKmando, 1, miPETValue, "")
@@ -476,9 +476,9 @@ Public Class classComunicaciones
 
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 8, False, "IMPRIME COMPROBANTE", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, False, "IMPRIME COMPROBANTE", miTKnum)
                         Case "RECLAMALINEACP"
-                            RaiseEvent EstadoMandos(miTKmando, 8, True, "RECLAMAR CP", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, True, "RECLAMAR CP", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.AccionesParaPosWin(miTKmando, 4, miPETValue, "")
@@ -497,9 +497,9 @@ Public Class classComunicaciones
 
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 8, False, "RECLAMAR CP", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, False, "RECLAMAR CP", miTKnum)
                         Case "ANULALINEACP"
-                            RaiseEvent EstadoMandos(miTKmando, 8, True, "ANULAR CP", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, True, "ANULAR CP", miTKnum)
                             Select Case miTKmando
                                 Case 1
                                     miRESP = miPETCtrl + "$" + miMando1.AccionesParaPosWin(miTKmando, 5, miPETValue, miPETValue2)
@@ -518,7 +518,7 @@ Public Class classComunicaciones
 
                             End Select
 
-                            RaiseEvent EstadoMandos(miTKmando, 8, False, "ANULAR CP", miTKnum)
+                            RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.Impresion, False, "ANULAR CP", miTKnum)
                         Case Else
                             miRESP = "No entiendo la pregunta"
                     End Select

@@ -386,9 +386,8 @@ Public Class frmPrincipal
 #Region "Comunicaciones"
 
   ''' <summary>
-  ''' One handler serves all six terminals. bNumPeticion picks the label: 1 status, 10 parameters, 2
-  ''' files, 3 open tables, 4 read table, 5 save table, 8 printing. Any other code only updates
-  ''' lbl9. A bNumMando outside 1 to 6 leaves the previously selected viewer in place.
+  ''' One handler serves all six terminals. bNumPeticion, an mMandoPeticion, picks the label; any
+  ''' other code only updates lbl9. A bNumMando outside 1 to 6 leaves the previously selected viewer in place.
   ''' </summary>
   Private Sub mCom1_EstadoMandos(bNumMando As Byte, bNumPeticion As Byte, bEstado As Boolean, sText As String, sNumTicket As String) Handles mCom1.EstadoMandos, mCom2.EstadoMandos, mCom3.EstadoMandos, mCom4.EstadoMandos, mCom5.EstadoMandos, mCom6.EstadoMandos
 
@@ -434,13 +433,13 @@ Public Class frmPrincipal
 
       ' Utilizamos el color
       Select Case bNumPeticion
-        Case 1
+        Case mMandoPeticion.Status
           With miControlVisor.lblStatus
             .ForeColor = miColor
             .Text = sText
           End With
 
-        Case 10
+        Case mMandoPeticion.LecturaParametros
 
           With miControlVisor.lblParam
             .ForeColor = miColor
@@ -448,32 +447,32 @@ Public Class frmPrincipal
           End With
 
 
-        Case 2
+        Case mMandoPeticion.ActualizacionFicheros
           With miControlVisor.lblActualizaFiles
             .ForeColor = miColor
             .Text = sText
           End With
 
-        Case 3
+        Case mMandoPeticion.MesasAbiertas
           With miControlVisor.lblMesasAbiertas
             .ForeColor = miColor
             .Text = sText
           End With
 
 
-        Case 4
+        Case mMandoPeticion.LeeMesa
           With miControlVisor.lblLeeMesa
             .ForeColor = miColor
             .Text = sText
           End With
 
-        Case 5
+        Case mMandoPeticion.GrabaMesa
           With miControlVisor.lblGrabaMesa
             .ForeColor = miColor
             .Text = sText
           End With
 
-        Case 8
+        Case mMandoPeticion.Impresion
           With miControlVisor.lblImpresion
             .ForeColor = miColor
             .Text = sText
