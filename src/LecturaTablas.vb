@@ -74,7 +74,7 @@ Module LecturaTablas
                 ' The connection is closed only on this path. On success it stays open after the
                 ' function returns.
                 SQLServer.BD_Cerrar()
-                ActualizaDatosFicheros = 0
+                ActualizaDatosFicheros = False
             End If
 
         Catch ex As Exception
@@ -135,7 +135,7 @@ Module LecturaTablas
             If dVariables.pTPV.Arqueo_Actual <> "NULO" Then
                 Return True
             Else
-                Return 0
+                Return False
             End If
 
         Catch ex As Exception
@@ -921,8 +921,7 @@ Module LecturaTablas
             Dim mns As String
             mns = "ERROR AL GRABAR PARÁMETRO A LA BASE DE DATOS: " & IDparametro
             MsgBox(mns, MsgBoxStyle.Information, "Atención")
-            ' 0 converts to False for the Boolean return.
-            Return 0
+            Return False
         End Try
 
     End Function
@@ -947,7 +946,7 @@ Module LecturaTablas
                 Numero_Arqueo = "NULO"
                 Numero_Turno = 0
                 rs1.Close()
-                Return 0
+                Return False
             End If
         Catch ex As Exception
             ' On an exception the ByRef arguments keep whatever they held before the call.
@@ -979,7 +978,7 @@ Module LecturaTablas
                 Return True
             Else
                 rs1.Close()
-                Return 0
+                Return False
             End If
         Catch ex As Exception
             cDebug.Graba_ControlDeErrores("AsignarTarifasSegunTurno", ex.Message)
