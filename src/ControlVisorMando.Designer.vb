@@ -25,7 +25,7 @@ Partial Class ControlVisorMando
         Me.TabControl = New System.Windows.Forms.TabControl()
         Me.TabMando = New System.Windows.Forms.TabPage()
         Me.lblParam = New System.Windows.Forms.Label()
-        Me.lbl9 = New System.Windows.Forms.Label()
+        Me.lblNumTicket = New System.Windows.Forms.Label()
         Me.lblImpresion = New System.Windows.Forms.Label()
         Me.lblCobraMesa = New System.Windows.Forms.Label()
         Me.lblEstadoMesa = New System.Windows.Forms.Label()
@@ -63,7 +63,7 @@ Partial Class ControlVisorMando
         '
         Me.TabMando.BackColor = System.Drawing.Color.FromArgb(CType(CType(181, Byte), Integer), CType(CType(182, Byte), Integer), CType(CType(148, Byte), Integer))
         Me.TabMando.Controls.Add(Me.lblParam)
-        Me.TabMando.Controls.Add(Me.lbl9)
+        Me.TabMando.Controls.Add(Me.lblNumTicket)
         Me.TabMando.Controls.Add(Me.lblImpresion)
         Me.TabMando.Controls.Add(Me.lblCobraMesa)
         Me.TabMando.Controls.Add(Me.lblEstadoMesa)
@@ -92,18 +92,18 @@ Partial Class ControlVisorMando
         Me.lblParam.TabIndex = 9
         Me.lblParam.Text = "LECTURA PARÁMETROS"
         '
-        'lbl9
+        'lblNumTicket
         '
-        Me.lbl9.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.lblNumTicket.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lbl9.BackColor = System.Drawing.Color.Transparent
-        Me.lbl9.Font = New System.Drawing.Font("Ubuntu", 8.999999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lbl9.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
-        Me.lbl9.Location = New System.Drawing.Point(7, 207)
-        Me.lbl9.Name = "lbl9"
-        Me.lbl9.Size = New System.Drawing.Size(235, 17)
-        Me.lbl9.TabIndex = 8
-        Me.lbl9.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblNumTicket.BackColor = System.Drawing.Color.Transparent
+        Me.lblNumTicket.Font = New System.Drawing.Font("Ubuntu", 8.999999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblNumTicket.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+        Me.lblNumTicket.Location = New System.Drawing.Point(7, 207)
+        Me.lblNumTicket.Name = "lblNumTicket"
+        Me.lblNumTicket.Size = New System.Drawing.Size(235, 17)
+        Me.lblNumTicket.TabIndex = 8
+        Me.lblNumTicket.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblImpresion
         '
@@ -329,7 +329,7 @@ Partial Class ControlVisorMando
     Friend WithEvents lblActualizaFiles As System.Windows.Forms.Label
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents TabConfig As System.Windows.Forms.TabPage
-    Friend WithEvents lbl9 As System.Windows.Forms.Label
+    Friend WithEvents lblNumTicket As System.Windows.Forms.Label
     Friend WithEvents lblImpresion As System.Windows.Forms.Label
     Friend WithEvents lblCobraMesa As System.Windows.Forms.Label
     Friend WithEvents lblEstadoMesa As System.Windows.Forms.Label

@@ -38,9 +38,9 @@ Module LecturaTablas
 
             nVariables.lkMesasListaAuto = Lee_Mesas_Asignadas()   ' Se genera la Lista SOLO POR SEGURIDAD de todas las mesas
 
-            ' Tariffs are chosen by the shift read inside Inializa_PARAMETROS, so they can only be
+            ' Tariffs are chosen by the shift read inside Inicializa_PARAMETROS, so they can only be
             ' assigned after it succeeds.
-            If Inializa_PARAMETROS() = True Then
+            If Inicializa_PARAMETROS() = True Then
                 Asignar_Tarifas_Segun_Turno_Actual()
 
                 ' Handset 1 is filled here and serves as the template for all the others.
@@ -86,7 +86,7 @@ Module LecturaTablas
     End Function
 
 
-    Private Function Inializa_PARAMETROS() As Boolean
+    Private Function Inicializa_PARAMETROS() As Boolean
         Try
             dVariables.pTPV.MODO_Aprendizaje = False
             dVariables.pTPV.numeroCaja = CStr(LeePG("040010"))                    '.- DATOS 4: Número Caja
@@ -140,7 +140,7 @@ Module LecturaTablas
 
         Catch ex As Exception
             ' Any exception leaves the function returning its default, False.
-            cDebug.Graba_ControlDeErrores("Inializa_Parametros", ex.Message)
+            cDebug.Graba_ControlDeErrores("Inicializa_Parametros", ex.Message)
         End Try
 
     End Function
@@ -930,7 +930,7 @@ Module LecturaTablas
         Try
 
             Dim rs1 As New ADODB.Recordset
-            ' Reads pTPV.numeroCaja, so Inializa_PARAMETROS must set it before this call. If
+            ' Reads pTPV.numeroCaja, so Inicializa_PARAMETROS must set it before this call. If
             ' several cash-ups are open for the till, the first row returned is used.
             dVariables.strSQL = "SELECT [Número Serie Arqueo],[Abierto],[Número Caja],[Turno Actual] FROM Arqueos WHERE [Número Caja]='" & Replace(dVariables.pTPV.numeroCaja, "'", "''") & "' AND [Abierto]=1"
             rs1.Open(dVariables.strSQL, dVariables.cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
@@ -942,7 +942,7 @@ Module LecturaTablas
                 rs1.Close()
                 Return True
             Else
-                ' 'NULO' is the sentinel Inializa_PARAMETROS tests for to mean "no open cash-up".
+                ' 'NULO' is the sentinel Inicializa_PARAMETROS tests for to mean "no open cash-up".
                 Numero_Arqueo = "NULO"
                 Numero_Turno = 0
                 rs1.Close()

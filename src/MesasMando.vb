@@ -222,7 +222,7 @@ Public Class MesasMando
 
     Function Graba_Lineas_Mesa_All(ByVal numMesa As String, ByVal extJSON As String) As String
 
-        Dim jsObjetc As Object
+        Dim jsObjeto As Object
         Dim c As Integer
         Dim sTextoError As String
         Dim status As String
@@ -257,10 +257,10 @@ Public Class MesasMando
         step1 = "LEER JSON"
 
         Dim oJson = New JavaScriptSerializer()
-        jsObjetc = oJson.Deserialize(Of Object)(extJSON)
+        jsObjeto = oJson.Deserialize(Of Object)(extJSON)
 
         c = 0
-        For Each Dict As Dictionary(Of String, Object) In jsObjetc
+        For Each Dict As Dictionary(Of String, Object) In jsObjeto
             c = c + 1
             If Dict IsNot Nothing Then
                 rsLineas.AddNew()

@@ -244,13 +244,13 @@ Public Class classComunicaciones
                             miRESP = miPETCtrl + "$" + MiFamilia.Drop + "|" + MiArticulo.Drop + "|" + MiArticuloProp.Drop + _
                             "|" + MiArticuloPVP.Drop + "|" + MiArticuloMDconcep.Drop + "|" + MiArticuloMD.Drop + "|" + MiArticuloFF.Drop + "|" + MiEmpleado.Drop + _
                             "|" + MiCombinable.Drop + "|" + MiOrdenPlato.Drop + "|" + MiConcepto.Drop + "|" + MiTarifa.Drop + "|" + MiImpuesto.Drop + "|" + MiFormaPago.Drop + _
-                            "|" + MiTicketLinea.Drop + "|" + MiplatoAutomatico.Drop + "|" + MiFamilia.Create + "|" + MiArticulo.Create + "|" + MiArticuloProp.Create + _
+                            "|" + MiTicketLinea.Drop + "|" + MiPlatoAutomatico.Drop + "|" + MiFamilia.Create + "|" + MiArticulo.Create + "|" + MiArticuloProp.Create + _
                             "|" + MiArticuloPVP.Create + "|" + MiArticuloMDconcep.Create + "|" + MiArticuloMD.Create + "|" + MiArticuloFF.Create + "|" + MiEmpleado.Create + _
                             "|" + MiCombinable.Create + "|" + MiOrdenPlato.Create + "|" + MiConcepto.Create + "|" + MiTarifa.Create + "|" + MiImpuesto.Create + "|" + MiFormaPago.Create + _
-                            "|" + MiTicketLinea.Create + "|" + MiplatoAutomatico.Create + "|" + MiFamilia.Insert + "|" + MiArticulo.Insert + "|" + MiArticuloProp.Insert + _
+                            "|" + MiTicketLinea.Create + "|" + MiPlatoAutomatico.Create + "|" + MiFamilia.Insert + "|" + MiArticulo.Insert + "|" + MiArticuloProp.Insert + _
                             "|" + MiArticuloPVP.Insert + "|" + MiArticuloMDconcep.Insert + "|" + MiArticuloMD.Insert + "|" + MiArticuloFF.Insert + "|" + MiEmpleado.Insert + _
                             "|" + MiCombinable.Insert + "|" + MiOrdenPlato.Insert + "|" + MiConcepto.Insert + "|" + MiTarifa.Insert + "|" + MiImpuesto.Insert + "|" + MiFormaPago.Insert + _
-                            "|" + MiplatoAutomatico.Insert
+                            "|" + MiPlatoAutomatico.Insert
                             RaiseEvent EstadoMandos(miTKmando, mMandoPeticion.ActualizacionFicheros, False, "ACTUALIZANDO FICHEROS", miTKnum)
 
                         Case "PARAM_SEG"

@@ -161,7 +161,7 @@ Public Class frmPrincipal
   ''' <param name="e"></param>
   ''' <remarks></remarks>
 
-  Private Sub frmMan_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+  Private Sub frmPrincipal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     cDebug.NumeroDeMando = 0
     cDebug.Capa = "Presentación"
@@ -249,7 +249,7 @@ Public Class frmPrincipal
 
 
     Catch ex As Exception
-      cDebug.Graba_ControlDeErrores("frmMan_Load", ex.Message)
+      cDebug.Graba_ControlDeErrores("frmPrincipal_Load", ex.Message)
     End Try
   End Sub
 
@@ -387,7 +387,8 @@ Public Class frmPrincipal
 
   ''' <summary>
   ''' One handler serves all six terminals. bNumPeticion, an mMandoPeticion, picks the label; any
-  ''' other code only updates lbl9. A bNumMando outside 1 to 6 leaves the previously selected viewer in place.
+  ''' other code only updates lblNumTicket. A bNumMando outside 1 to 6 leaves the previously selected
+  ''' viewer in place.
   ''' </summary>
   Private Sub mCom1_EstadoMandos(bNumMando As Byte, bNumPeticion As Byte, bEstado As Boolean, sText As String, sNumTicket As String) Handles mCom1.EstadoMandos, mCom2.EstadoMandos, mCom3.EstadoMandos, mCom4.EstadoMandos, mCom5.EstadoMandos, mCom6.EstadoMandos
 
@@ -490,7 +491,7 @@ Public Class frmPrincipal
 
       End Select
 
-      miControlVisor.lbl9.Text = sNumTicket
+      miControlVisor.lblNumTicket.Text = sNumTicket
 
     Catch ex As Exception
       cDebug.Graba_ControlDeErrores("mCom1_EstadoMandos", ex.Message)

@@ -39,7 +39,7 @@ Public Class TerminalesTests
         RemoveHandler p.Ventana.ControlVisorMando2.lblStatus.ForeColorChanged, anota
         Assert.Equal({hiloVentana, hiloVentana}, hilos)
         Assert.Equal("COMPROBAR CONEXIÓN", p.Ventana.ControlVisorMando2.lblStatus.Text)
-        Assert.Equal("42", p.Ventana.ControlVisorMando2.lbl9.Text)
+        Assert.Equal("42", p.Ventana.ControlVisorMando2.lblNumTicket.Text)
         Assert.Equal("STATUS$Mando NO Autorizado!", Programa.Envia("TK|7|1|STATUS"))
     End Sub
 
