@@ -68,9 +68,7 @@ Module LecturaTablas
                 ' ***************************************************************
                 '.-  Si no encuentra los parámetros necesarios en la tabla,
                 ' finaliza la carga del programa
-                Dim mns As String
-                mns = "ANTES DE COMENZAR CON LOS MANDOS, DEBE ABRIR UN ARQUEO EN EL T.P.V."
-                MsgBox(mns, MsgBoxStyle.Information, "Atención")
+                MsgBox("ANTES DE COMENZAR CON LOS MANDOS, DEBE ABRIR UN ARQUEO EN EL T.P.V.", MsgBoxStyle.Information, "Atención")
                 ' The connection is closed only on this path. On success it stays open after the
                 ' function returns.
                 SQLServer.BD_Cerrar()
@@ -525,7 +523,7 @@ Module LecturaTablas
     '###################################################################################################
     Private Function Extraer_Filtro_Familia() As String
         Try
-            Dim Filtro_Completo, Cadena As String
+            Dim Filtro_Completo As String
             Filtro_Completo = ""
 
             Dim rs As New ADODB.Recordset
@@ -555,14 +553,12 @@ Module LecturaTablas
             rs = Nothing
 
             ' Rellenamos la matriz de filtros de FAMILIAS SI la hubiera. Y si no se sale... 0
-            Cadena = Filtro_Completo
-
             ' No filter rows for this till, so only the hidden-in-sale exclusion applies.
-            If Cadena = "" Then
-                Cadena = " WHERE [Ocultar en Venta]=0 "
+            If Filtro_Completo = "" Then
+                Filtro_Completo = " WHERE [Ocultar en Venta]=0 "
             End If
 
-            Return Cadena
+            Return Filtro_Completo
 
         Catch ex As Exception
             ' On failure the function returns Nothing.
@@ -876,9 +872,7 @@ Module LecturaTablas
             rs.Open(dVariables.strSQL, dVariables.cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
             If rs.EOF Then
                 rs.Close()
-                Dim mns As String
-                mns = "NO EXISTE PARÁMETRO: " & IDparametro & " de la Caja: " & Mi_Caja
-                MsgBox(mns, MsgBoxStyle.Information, "Atención")
+                MsgBox("NO EXISTE PARÁMETRO: " & IDparametro & " de la Caja: " & Mi_Caja, MsgBoxStyle.Information, "Atención")
                 Return ""
             End If
             Dim Valor As Object = rs.Fields("Valor").Value
@@ -891,9 +885,7 @@ Module LecturaTablas
             End If
 
         Catch ex As Exception
-            Dim mns As String
-            mns = "ERROR AL LEER PARÁMETRO DE LA BASE DE DATOS: " & IDparametro
-            MsgBox(mns, MsgBoxStyle.Information, "Atención")
+            MsgBox("ERROR AL LEER PARÁMETRO DE LA BASE DE DATOS: " & IDparametro, MsgBoxStyle.Information, "Atención")
             Return ""
         End Try
     End Function
@@ -918,9 +910,7 @@ Module LecturaTablas
 
 
         Catch ex As Exception
-            Dim mns As String
-            mns = "ERROR AL GRABAR PARÁMETRO A LA BASE DE DATOS: " & IDparametro
-            MsgBox(mns, MsgBoxStyle.Information, "Atención")
+            MsgBox("ERROR AL GRABAR PARÁMETRO A LA BASE DE DATOS: " & IDparametro, MsgBoxStyle.Information, "Atención")
             Return False
         End Try
 
@@ -989,7 +979,6 @@ Module LecturaTablas
     Public Function obtener_Justificante_Ingreso(numeroCaja As String) As String
         Try
             Dim Cad1, Cad2 As String
-            Dim Valor As String
 
             Cad1 = ""
             Cad2 = ""
@@ -1038,12 +1027,10 @@ Module LecturaTablas
             If Cad1 > Cad2 Then
                 ' Example: numeroCaja '0001' with Cad1 '000041' and Cad2 '000039' gives
                 ' '0001000042'. Past 999999 the counter part grows to seven digits ('1000000').
-                Valor = numeroCaja & Format(CLng(Right(Cad1, 6)) + 1, "000000")
+                Return numeroCaja & Format(CLng(Right(Cad1, 6)) + 1, "000000")
             Else
-                Valor = numeroCaja & Format(CLng(Right(Cad2, 6)) + 1, "000000")
+                Return numeroCaja & Format(CLng(Right(Cad2, 6)) + 1, "000000")
             End If
-
-            Return Valor
 
         Catch ex As Exception
             cDebug.Graba_ControlDeErrores("ObtenerJustificanteIngreso", ex.Message)

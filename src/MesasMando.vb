@@ -184,14 +184,7 @@ Public Class MesasMando
         MiTicketLinea.Create = "CREATE TABLE IF NOT EXISTS Tickets_Lineas(" & sCrea & ");"
         MiTicketLinea.Insert = ""
 
-        Dim sLinea As String
-        Dim sGraba As String
         Do While rs.EOF = False
-            sLinea = "VALUES('" &
-                rs.Fields("Código Artículo").Value.ToString & "','" &
-                rs.Fields("Descripción").Value.ToString & "','" &
-                rs.Fields("Descripción Breve").Value.ToString & "','" &
-                rs.Fields("Código Familia").Value.ToString & "')"
             sCrea = "VALUES("
             For a = 0 To rs.Fields.Count - 1
                 sValor = SqlTexto(rs.Fields(a).Value.ToString)
@@ -211,8 +204,7 @@ Public Class MesasMando
 
             'Graba en la tabla rota
             MiTicketLinea.Insert = MiTicketLinea.Insert.Remove(MiTicketLinea.Insert.Length - 1)
-            sGraba = MiTicketLinea.Drop & "|" & MiTicketLinea.Create & "|" & MiTicketLinea.Insert
-            Return sGraba
+            Return MiTicketLinea.Drop & "|" & MiTicketLinea.Create & "|" & MiTicketLinea.Insert
 
         End If
 
@@ -224,8 +216,6 @@ Public Class MesasMando
 
         Dim jsObjeto As Object
         Dim c As Integer
-        Dim sTextoError As String
-        Dim status As String
 
         '---------------------------------------------------------
         'si hay un error estos valores nos permitiran localizarlo
@@ -340,14 +330,11 @@ Public Class MesasMando
         rsLineas = Nothing
         cnn.CommitTrans()
 
-        status = "OK"
-
-        Graba_Lineas_Mesa_All = status
+        Graba_Lineas_Mesa_All = "OK"
 
         Exit Function
 L0:
-        sTextoError = "ERROR AL GRABAR LINEAS. REVISE LA MESA EN EL TPV. " & step1 & "= " & Err.Number.ToString & ": " & Err.Description
-        Graba_Lineas_Mesa_All = sTextoError
+        Graba_Lineas_Mesa_All = "ERROR AL GRABAR LINEAS. REVISE LA MESA EN EL TPV. " & step1 & "= " & Err.Number.ToString & ": " & Err.Description
         Exit Function
 L1:
         Console.Write(step1 & ": " & Err.Description)

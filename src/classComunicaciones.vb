@@ -1,10 +1,5 @@
 Imports System.IO
-Imports System.Text
 Imports System.Net
-Imports System.Security.Cryptography
-Imports System.Net.Dns
-Imports System.Threading
-Imports System.Web
 
 Public Class classComunicaciones
     Public m_listener As HttpListener
@@ -113,7 +108,6 @@ Public Class classComunicaciones
         Try
 
 
-            Dim mando As Short = 0
             Dim mandoOK As Boolean = False
             If Not m_listener.IsListening Then
                 Return
@@ -133,10 +127,8 @@ Public Class classComunicaciones
             Try
 
                 ' read the POST data
-                Dim myHttpListenerRequest As HttpListenerRequest = Request
-                Dim myHttpListenerResponse As HttpListenerResponse = Nothing
-                Dim inStream As Stream = myHttpListenerRequest.InputStream
-                Dim Encoding As System.Text.Encoding = myHttpListenerRequest.ContentEncoding
+                Dim inStream As Stream = Request.InputStream
+                Dim Encoding As System.Text.Encoding = Request.ContentEncoding
                 Dim reader As New StreamReader(inStream, Encoding)
                 Dim sRequest As String = reader.ReadToEnd()
                 inStream.Close()
@@ -530,8 +522,6 @@ Public Class classComunicaciones
                 If mDebugEnviosAlMando Then
                     RaiseEvent MensajeEnvios(miRESP)
                 End If
-                ' Obtain a response object.
-                Response = context.Response
                 ' Construct a response. 
                 Dim buffer() As Byte = System.Text.Encoding.UTF8.GetBytes(theData)
                 ' Get a response stream and write the response to it.
@@ -562,7 +552,7 @@ Public Class classComunicaciones
 
 
     Public Function SendData(ByVal dataToSend As String) As String
-        Return dataToSend.ToString
+        Return dataToSend
     End Function
 
 End Class

@@ -29,7 +29,7 @@ Public Class classSockets
                         ' The reply is also awaited three seconds at most.
                         clientSocket.ReceiveTimeout = 3000
                         Estado = LeerSocket(clientSocket)
-                        If Estado.Substring(0, 2).ToString <> "OK" Then
+                        If Estado.Substring(0, 2) <> "OK" Then
                             Estado = "Error de Conexión"
                             Throw New Exception(Estado)
                         End If

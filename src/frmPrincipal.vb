@@ -1,5 +1,3 @@
-Imports ADODB
-
 Public Class frmPrincipal
 
 
@@ -299,7 +297,6 @@ Public Class frmPrincipal
         Dim ver As System.Deployment.Application.ApplicationDeployment
         ver = System.Deployment.Application.ApplicationDeployment.CurrentDeployment
 
-        lkVersion = ver.CurrentVersion.ToString
         lkVersion = ver.CurrentVersion.Major.ToString & "." & ver.CurrentVersion.Minor.ToString & "." & ver.CurrentVersion.Revision.ToString
 
         Status.Items("Version").Text = "Versión: " & ver.CurrentVersion.ToString
