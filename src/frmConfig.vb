@@ -78,8 +78,8 @@ Public Class frmConfig
     Private Sub frmConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
-        ' Any failed assignment is skipped and loading carries on. At 533 the stored "1" converts
-        ' to True, but an empty value fails to convert, so the checkbox stays unchecked.
+        ' Any failed assignment is skipped and loading carries on. A stored PoswinArranque "1"
+        ' converts to True, but an empty value fails to convert, so the checkbox stays unchecked.
         On Error Resume Next
 
         txtCarpetaImagenes.Text = nVariables.lkPathImagenes
